@@ -153,6 +153,7 @@ Partial Class main
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Name = "main"
+        Me.ShowInTaskbar = False
         Me.Text = "Form1"
         CType(Me.FSW_local, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.FSW_remote, System.ComponentModel.ISupportInitialize).EndInit()
