@@ -315,6 +315,8 @@ Public Class main
     Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
         Try
             Log.writeLog("Try to close Application", "Closed" & vbTab & vbTab & vbTab)
+            ' The tray icon goes first: under Mono, End hangs while it is still shown.
+            NotifyIcon.Visible = False
             ' Close() is cancelled by OnFormClosing, so End is what actually stops the process.
             Me.Close()
             End
