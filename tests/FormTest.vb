@@ -89,5 +89,8 @@ Public MustInherit Class FormTest
         CyriVio.My.Forms.MainConfig = Nothing
         CyriVio.My.Forms.main = Nothing
         answerer.Dispose()
+        For Each folder As String In {LocalDir, RemoteDir}
+            If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Next
     End Sub
 End Class

@@ -21,7 +21,7 @@ Public Class StartTests
         Assert.Equal(LocalDir, config.txt_localPath.Text)
         Assert.Equal(RemoteDir, config.txt_remotePath.Text)
 
-        Dim otherRemote As String = Directory.CreateDirectory(RemoteDir & "-other").FullName
+        Dim otherRemote As String = Directory.CreateDirectory(Path.Combine(RemoteDir, "other")).FullName
         config.txt_remotePath.Text = otherRemote
         config.btn_save.PerformClick()
 
