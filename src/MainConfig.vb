@@ -47,7 +47,7 @@ Public Class MainConfig
                 ' This replaces the designer's CommonDocuments root each time the dialog opens.
                 .RootFolder = Environment.SpecialFolder.MyComputer
                 .Description = "Enter Path to local Directory"
-                .ShowDialog()
+                If .ShowDialog() <> DialogResult.OK Then Return
 
             End With
             txt_localPath.Text = FolderBrowserDialog_local.SelectedPath.ToString
@@ -61,7 +61,7 @@ Public Class MainConfig
             With FolderBrowserDialog_remote
                 .RootFolder = Environment.SpecialFolder.MyComputer
                 .Description = "Enter Path to remote Directory"
-                .ShowDialog()
+                If .ShowDialog() <> DialogResult.OK Then Return
 
             End With
             txt_remotePath.Text = FolderBrowserDialog_remote.SelectedPath.ToString

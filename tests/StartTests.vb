@@ -35,6 +35,26 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub CancelledFolderBrowserKeepsThePath()
+        Start("0", "localhost")
+        Dim config As CyriVio.MainConfig = CyriVio.My.Forms.MainConfig
+        Using canceller As New Timer With {.Interval = 200, .Enabled = True}
+            AddHandler canceller.Tick,
+                Sub()
+                    For Each dialog As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                        Dim cancel As Button = dialog.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Cancel")
+                        If cancel IsNot Nothing Then cancel.PerformClick()
+                    Next
+                End Sub
+            config.btn_localPath.PerformClick()
+            config.btn_remotePath.PerformClick()
+        End Using
+
+        Assert.Equal(LocalDir, config.txt_localPath.Text)
+        Assert.Equal(RemoteDir, config.txt_remotePath.Text)
+    End Sub
+
+    <Fact>
     Public Sub ConfigurationRefusesTheFirstBadFieldAndSavesNothing()
         Start("0", "localhost")
         Dim config As CyriVio.MainConfig = CyriVio.My.Forms.MainConfig
