@@ -126,14 +126,17 @@ Public Class main
                 Dim filter As New Microsoft.Synchronization.Files.FileSyncScopeFilter()
                 Dim orchestrator As New Microsoft.Synchronization.SyncOrchestrator()
                 ' Both providers get the same filter and options, and the two folder paths are
-                ' reread from conf.xml on every sync.
-                orchestrator.LocalProvider = New Microsoft.Synchronization.Files.FileSyncProvider(LocalPath, filter, options)
-                orchestrator.RemoteProvider = New Microsoft.Synchronization.Files.FileSyncProvider(RemotePath, filter, options)
-                ' Synchronize blocks this worker thread until the run ends. The change totals are
-                ' then written to the log.
-                Dim syncStats As Microsoft.Synchronization.SyncOperationStatistics = orchestrator.Synchronize()
-                Log.writeLog("" & vbTab & "Download Changes" & vbTab & "=" & vbTab & syncStats.DownloadChangesTotal, "Syncronization")
-                Log.writeLog("" & vbTab & "Upload Changes" & vbTab & vbTab & "=" & vbTab & syncStats.UploadChangesTotal, "Syncronization")
+                ' reread from conf.xml on every sync. Using releases their metadata files, even when
+                ' the sync fails.
+                Using localProvider As New Microsoft.Synchronization.Files.FileSyncProvider(LocalPath, filter, options), remoteProvider As New Microsoft.Synchronization.Files.FileSyncProvider(RemotePath, filter, options)
+                    orchestrator.LocalProvider = localProvider
+                    orchestrator.RemoteProvider = remoteProvider
+                    ' Synchronize blocks this worker thread until the run ends. The change totals are
+                    ' then written to the log.
+                    Dim syncStats As Microsoft.Synchronization.SyncOperationStatistics = orchestrator.Synchronize()
+                    Log.writeLog("" & vbTab & "Download Changes" & vbTab & "=" & vbTab & syncStats.DownloadChangesTotal, "Syncronization")
+                    Log.writeLog("" & vbTab & "Upload Changes" & vbTab & vbTab & "=" & vbTab & syncStats.UploadChangesTotal, "Syncronization")
+                End Using
 
                 NotifyIcon.Icon = My.Resources.database_check_ns_32x32
             End If

@@ -79,9 +79,11 @@ Public MustInherit Class FormTest
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' Under Mono the form's Dispose reaches none of these; a tray icon left for the finalizer
-        ' hangs the test host's exit.
+        ' The form stays, so its timer would go on syncing the next test's folders. Under Mono the
+        ' form's Dispose reaches none of these; a tray icon left for the finalizer hangs the test
+        ' host's exit.
         If form IsNot Nothing Then
+            form.Timer1.Dispose()
             form.FSW_local.Dispose()
             form.FSW_remote.Dispose()
             form.NotifyIcon.Dispose()

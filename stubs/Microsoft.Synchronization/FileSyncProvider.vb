@@ -7,12 +7,15 @@ Imports System.IO
 Namespace Files
 
     Public Class FileSyncProvider
+        Implements IDisposable
+
         ''' <summary>
         ''' What the folder held after the last sync: one line a file, its last write time in UTC
         ''' ticks, a tab, then its path below the root. It is never synced itself.
         ''' </summary>
         Friend Const MetadataFileName As String = "sync.metadata"
         Private ReadOnly root As String
+        Private store As FileStream
 
         ''' <summary>
         ''' The filter and options are the empty filter and None: every file below the root, with
@@ -39,23 +42,37 @@ Namespace Files
             Return files
         End Function
 
+        ''' <summary>
+        ''' The metadata file is opened, unshared, on first use and stays open until Dispose.
+        ''' </summary>
+        Private Function MetadataStore() As FileStream
+            If store Is Nothing Then store = New FileStream(FullPath(MetadataFileName), FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.None)
+            store.Position = 0
+            Return store
+        End Function
+
         Friend Function ReadMetadata() As Dictionary(Of String, Long)
             Dim files As New Dictionary(Of String, Long)
-            If File.Exists(FullPath(MetadataFileName)) Then
-                For Each line As String In File.ReadAllLines(FullPath(MetadataFileName))
-                    Dim parts() As String = line.Split(New Char() {ControlChars.Tab}, 2)
+            Using reader As New StreamReader(MetadataStore(), Text.Encoding.UTF8, True, 4096, True)
+                Do Until reader.EndOfStream
+                    Dim parts() As String = reader.ReadLine().Split(New Char() {ControlChars.Tab}, 2)
                     files(parts(1)) = Long.Parse(parts(0))
-                Next
-            End If
+                Loop
+            End Using
             Return files
         End Function
 
         Friend Sub WriteMetadata()
-            Dim lines As New List(Of String)
-            For Each entry As KeyValuePair(Of String, Long) In ReadFiles()
-                lines.Add(entry.Value & ControlChars.Tab & entry.Key)
-            Next
-            File.WriteAllLines(FullPath(MetadataFileName), lines)
+            MetadataStore().SetLength(0)
+            Using writer As New StreamWriter(store, New Text.UTF8Encoding(False), 4096, True)
+                For Each entry As KeyValuePair(Of String, Long) In ReadFiles()
+                    writer.WriteLine(entry.Value & ControlChars.Tab & entry.Key)
+                Next
+            End Using
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If store IsNot Nothing Then store.Dispose()
         End Sub
     End Class
 
