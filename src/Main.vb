@@ -105,17 +105,21 @@ Public Class main
 
     Private Sub MySyncTreadTask()
         Try
-            ' This method runs on a background thread and writes to the label, icon, menu and text
-            ' box directly.
+            ' This method runs on a background thread and hands its writes to the label, icon, menu
+            ' and text box to the form's thread with Invoke.
             Control.CheckForIllegalCrossThreadCalls = False
-            lblStateValue.Text = "running"
-            lblStateValue.ForeColor = Color.Orange
+            Me.Invoke(Sub()
+                          lblStateValue.Text = "running"
+                          lblStateValue.ForeColor = Color.Orange
+                      End Sub)
 
             If Check.CheckIsOnline = "Online" Then
-                ContextMenuStrip1.Enabled = True
-                NotifyIcon.Icon = My.Resources.database_sync_ns_32x32
+                Me.Invoke(Sub()
+                              ContextMenuStrip1.Enabled = True
+                              NotifyIcon.Icon = My.Resources.database_sync_ns_32x32
+                          End Sub)
                 Log.writeLog("|===================================>Synconization started<====================================|", "Syncronization")
-                txtStatus.Text += DateTime.Now & vbTab & "Synconization started" & vbCrLf
+                Me.Invoke(Sub() txtStatus.Text += DateTime.Now & vbTab & "Synconization started" & vbCrLf)
 
                 'Sync
                 Dim xmlTree As XDocument = XDocument.Load(My.Application.Info.DirectoryPath & "\config\conf.xml")
@@ -138,30 +142,38 @@ Public Class main
                     Log.writeLog("" & vbTab & "Upload Changes" & vbTab & vbTab & "=" & vbTab & syncStats.UploadChangesTotal, "Syncronization")
                 End Using
 
-                NotifyIcon.Icon = My.Resources.database_check_ns_32x32
+                Me.Invoke(Sub() NotifyIcon.Icon = My.Resources.database_check_ns_32x32)
             End If
 
             ' The network is checked again after the sync. If it is now offline, the label goes to
             ' "idle", not "offline", and the finished lines are skipped.
             If Check.CheckIsOnline = "Offline" Then
-                ContextMenuStrip1.Enabled = False
-                NotifyIcon.Icon = My.Resources.database_remove_ns_32x32
-                lblStateValue.Text = "idle"
-                lblStateValue.ForeColor = Color.Green
+                Me.Invoke(Sub()
+                              ContextMenuStrip1.Enabled = False
+                              NotifyIcon.Icon = My.Resources.database_remove_ns_32x32
+                              lblStateValue.Text = "idle"
+                              lblStateValue.ForeColor = Color.Green
+                          End Sub)
                 Exit Sub
             End If
 
         Catch ex As Exception
             MessageBox.Show(ex.Message & vbCrLf & vbCrLf & "Module=Main.vb" & vbCrLf & "Function=MySyncTreadTask()", myAppNameVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ' Leaving here skips the reset below, so the label keeps "running" and the idle check
-            ' blocks later syncs.
+            ' Once the message is answered the label goes back to "idle", so later syncs run;
+            ' the finished lines are skipped.
+            Me.Invoke(Sub()
+                          lblStateValue.Text = "idle"
+                          lblStateValue.ForeColor = Color.Green
+                      End Sub)
             Exit Sub
         End Try
         Log.writeLog("|===================================>Synconization finished<===================================|", "Syncronization")
-        txtStatus.Text += DateTime.Now & vbTab & "Synconization finished" & vbCrLf
+        Me.Invoke(Sub()
+                      txtStatus.Text += DateTime.Now & vbTab & "Synconization finished" & vbCrLf
 
-        lblStateValue.Text = "idle"
-        lblStateValue.ForeColor = Color.Green
+                      lblStateValue.Text = "idle"
+                      lblStateValue.ForeColor = Color.Green
+                  End Sub)
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
