@@ -192,9 +192,10 @@ Public Class main
                     lblStateValue.ForeColor = Color.Green
                 End If
                 ' The label text doubles as the sync state. A thread starts only while it reads
-                ' "idle". The worker sets "running", which keeps a second tick from starting a
-                ' parallel sync.
+                ' "idle". It reads "running" before the thread starts, which keeps a second tick
+                ' or a click from starting a parallel sync.
                 If lblStateValue.Text = "idle" Then
+                    lblStateValue.Text = "running"
                     MySyncTread.IsBackground = True
                     MySyncTread.Start()
                     NotifyIcon.Icon = My.Resources.database_sync_ns_32x32
@@ -311,6 +312,7 @@ Public Class main
                 ' This uses the same idle gate as Timer1_Tick, so a click during a running sync
                 ' starts nothing.
                 If lblStateValue.Text = "idle" Then
+                    lblStateValue.Text = "running"
                     MySyncTread.IsBackground = True
                     MySyncTread.Start()
                     NotifyIcon.Icon = My.Resources.database_sync_ns_32x32
