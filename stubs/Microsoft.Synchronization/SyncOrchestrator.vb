@@ -11,7 +11,9 @@ Public Class SyncOrchestrator
     ''' <summary>
     ''' A file new or changed on one side since the last sync is copied to the other, a file
     ''' deleted on one side is deleted on the other, and when both sides changed a file the newer
-    ''' one wins. Local to remote counts as upload, remote to local as download.
+    ''' one wins. A file that the other side never held (a new folder, or one that lost its
+    ''' sync.metadata) is copied there too. Local to remote counts as upload, remote to local as
+    ''' download.
     ''' </summary>
     Public Function Synchronize() As SyncOperationStatistics
         Dim stats As New SyncOperationStatistics
@@ -37,6 +39,12 @@ Public Class SyncOrchestrator
                     stats.UploadChangesTotal += 1
                 ElseIf remoteLast.ContainsKey(name) AndAlso Not remoteNow.ContainsKey(name) AndAlso localNow.ContainsKey(name) Then
                     File.Delete(LocalProvider.FullPath(name))
+                    stats.DownloadChangesTotal += 1
+                ElseIf localNow.ContainsKey(name) AndAlso Not remoteNow.ContainsKey(name) AndAlso Not remoteLast.ContainsKey(name) Then
+                    CopyFile(LocalProvider, RemoteProvider, name)
+                    stats.UploadChangesTotal += 1
+                ElseIf remoteNow.ContainsKey(name) AndAlso Not localNow.ContainsKey(name) AndAlso Not localLast.ContainsKey(name) Then
+                    CopyFile(RemoteProvider, LocalProvider, name)
                     stats.DownloadChangesTotal += 1
                 End If
             End If
