@@ -25,8 +25,8 @@ Public Class SyncOrchestrator
         names.UnionWith(remoteLast.Keys)
 
         For Each name As String In names
-            Dim localChanged As Boolean = Changed(name, localNow, localLast)
-            Dim remoteChanged As Boolean = Changed(name, remoteNow, remoteLast)
+            Dim localChanged As Boolean = Changed(name, localNow, localLast, remoteNow, remoteLast)
+            Dim remoteChanged As Boolean = Changed(name, remoteNow, remoteLast, localNow, localLast)
             If localChanged AndAlso (Not remoteChanged OrElse localNow(name) > remoteNow(name)) Then
                 CopyFile(LocalProvider, RemoteProvider, name)
                 stats.UploadChangesTotal += 1
@@ -40,12 +40,6 @@ Public Class SyncOrchestrator
                 ElseIf remoteLast.ContainsKey(name) AndAlso Not remoteNow.ContainsKey(name) AndAlso localNow.ContainsKey(name) Then
                     File.Delete(LocalProvider.FullPath(name))
                     stats.DownloadChangesTotal += 1
-                ElseIf localNow.ContainsKey(name) AndAlso Not remoteNow.ContainsKey(name) AndAlso Not remoteLast.ContainsKey(name) Then
-                    CopyFile(LocalProvider, RemoteProvider, name)
-                    stats.UploadChangesTotal += 1
-                ElseIf remoteNow.ContainsKey(name) AndAlso Not localNow.ContainsKey(name) AndAlso Not localLast.ContainsKey(name) Then
-                    CopyFile(RemoteProvider, LocalProvider, name)
-                    stats.DownloadChangesTotal += 1
                 End If
             End If
         Next
@@ -55,8 +49,13 @@ Public Class SyncOrchestrator
         Return stats
     End Function
 
-    Private Shared Function Changed(ByVal name As String, ByVal now As Dictionary(Of String, Long), ByVal last As Dictionary(Of String, Long)) As Boolean
-        Return now.ContainsKey(name) AndAlso (Not last.ContainsKey(name) OrElse last(name) <> now(name))
+    ''' <summary>
+    ''' A file is a change to pass on when it is new or changed since the last sync, or when the
+    ''' other side has never held it.
+    ''' </summary>
+    Private Shared Function Changed(ByVal name As String, ByVal now As Dictionary(Of String, Long), ByVal last As Dictionary(Of String, Long), ByVal otherNow As Dictionary(Of String, Long), ByVal otherLast As Dictionary(Of String, Long)) As Boolean
+        Return now.ContainsKey(name) AndAlso (Not last.ContainsKey(name) OrElse last(name) <> now(name) OrElse
+            Not (otherNow.ContainsKey(name) OrElse otherLast.ContainsKey(name)))
     End Function
 
     ''' <summary>
