@@ -83,7 +83,7 @@ Public Class main
                     Me.Opacity = 0
 
                     'set Icon
-                    ContextMenuStrip1.Items(1).Enabled = False
+                    SyncNowToolStripMenuItem.Enabled = False
                     lblStateValue.Text = "offline"
                     lblStateValue.ForeColor = Color.Red
                     NotifyIcon.Icon = My.Resources.database_remove_ns_32x32
@@ -179,9 +179,7 @@ Public Class main
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Try
             If Check.CheckIsOnline = "Online" Then
-                ' Items(1) is "Sync now", going by the designer order Open, Sync now, Properties,
-                ' Log, Exit.
-                ContextMenuStrip1.Items(1).Enabled = True
+                SyncNowToolStripMenuItem.Enabled = True
                 NotifyIcon.Icon = My.Resources.database_check_ns_32x32
                 ' A new thread is built on every tick but only started when the state is idle.
                 Dim MySyncTread As New Thread(AddressOf MySyncTreadTask)
@@ -202,7 +200,7 @@ Public Class main
                 End If
             End If
             If Check.CheckIsOnline = "Offline" Then
-                ContextMenuStrip1.Items(1).Enabled = False
+                SyncNowToolStripMenuItem.Enabled = False
                 lblStateValue.Text = "offline"
                 lblStateValue.ForeColor = Color.Red
                 NotifyIcon.Icon = My.Resources.database_remove_ns_32x32
