@@ -138,8 +138,8 @@ Public Class main
                     ' Synchronize blocks this worker thread until the run ends. The change totals are
                     ' then written to the log.
                     Dim syncStats As Microsoft.Synchronization.SyncOperationStatistics = orchestrator.Synchronize()
-                    Log.writeLog("" & vbTab & "Download Changes" & vbTab & "=" & vbTab & syncStats.DownloadChangesTotal, "Syncronization")
-                    Log.writeLog("" & vbTab & "Upload Changes" & vbTab & vbTab & "=" & vbTab & syncStats.UploadChangesTotal, "Syncronization")
+                    Log.writeLog(vbTab & "Download Changes" & vbTab & "=" & vbTab & syncStats.DownloadChangesTotal, "Syncronization")
+                    Log.writeLog(vbTab & "Upload Changes" & vbTab & vbTab & "=" & vbTab & syncStats.UploadChangesTotal, "Syncronization")
                 End Using
 
                 Me.Invoke(Sub() NotifyIcon.Icon = My.Resources.database_check_ns_32x32)
