@@ -342,10 +342,9 @@ Public Class main
     End Sub
     Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
         Try
-            ' The close reason is matched by its enum name. Only WindowsShutDown lets the form
-            ' close. Every other close, including Close() calls in this class, hides it to the
-            ' tray instead.
-            If (e.CloseReason.ToString = "WindowsShutDown") Then
+            ' Only WindowsShutDown lets the form close. Every other close, including Close() calls
+            ' in this class, hides it to the tray instead.
+            If e.CloseReason = CloseReason.WindowsShutDown Then
                 e.Cancel = False
                 Me.Close()
             Else
