@@ -27,9 +27,9 @@ Module Check
                 Return result
             End If
 
-            Dim asPath As String = My.Application.Info.DirectoryPath & "\config\conf.xml"
-            If Not File.Exists(asPath) Then
-                MessageBox.Show("Configuration File conf.xml not found" & vbNewLine & vbNewLine & asPath & vbNewLine & vbNewLine & "Module=Check.vb" & vbNewLine & "Function=CheckEnv()", myAppNameVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Dim xmlPath As String = My.Application.Info.DirectoryPath & "\config\conf.xml"
+            If Not File.Exists(xmlPath) Then
+                MessageBox.Show("Configuration File conf.xml not found" & vbNewLine & vbNewLine & xmlPath & vbNewLine & vbNewLine & "Module=Check.vb" & vbNewLine & "Function=CheckEnv()", myAppNameVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 result = "Error"
                 Return result
             End If
@@ -52,11 +52,11 @@ Module Check
         Dim result As String = Nothing
         Try
             Dim xmlPath As String = My.Application.Info.DirectoryPath & "\config\conf.xml"
-            Dim asXDoc As XDocument = XDocument.Load(xmlPath)
+            Dim xmlDoc As XDocument = XDocument.Load(xmlPath)
             ' A missing element yields Nothing, and Directory.Exists(Nothing) is False, so the
             ' dialog then shows an empty path.
-            Dim LocalPath As String = asXDoc.<config>.<LocalPath>.Value
-            Dim RemotePath As String = asXDoc.<config>.<RemotePath>.Value
+            Dim LocalPath As String = xmlDoc.<config>.<LocalPath>.Value
+            Dim RemotePath As String = xmlDoc.<config>.<RemotePath>.Value
             If Not Directory.Exists(LocalPath) Then
                 MessageBox.Show("Check LocalPath settings in conf.xml" & vbNewLine & vbNewLine & LocalPath & vbNewLine & vbNewLine & "Module=Check.vb" & vbNewLine & "Function=CheckPath()", myAppNameVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 result = "Error"
@@ -88,8 +88,8 @@ Module Check
         Try
 
             Dim xmlPath As String = My.Application.Info.DirectoryPath & "\config\conf.xml"
-            Dim asXDoc As XDocument = XDocument.Load(xmlPath)
-            Dim PingIP As String = asXDoc.<config>.<CheckIsOnlineIP>.Value
+            Dim xmlDoc As XDocument = XDocument.Load(xmlPath)
+            Dim PingIP As String = xmlDoc.<config>.<CheckIsOnlineIP>.Value
 
             Dim bPingresult As Boolean = False
 
