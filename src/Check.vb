@@ -10,37 +10,30 @@ Module Check
     ''' stop at the first failure, so at most one dialog appears.
     ''' </summary>
     Public Function CheckEnv() As String
-        Dim result As String = Nothing
-
         Try
             Dim sPath As String = My.Application.Info.DirectoryPath & "\config"
             If Not Directory.Exists(sPath) Then
                 MessageBox.Show("Path to config Directory not found" & vbNewLine & vbNewLine & sPath & vbNewLine & vbNewLine & "Module=Check.vb" & vbNewLine & "Function=CheckEnv()", myAppNameVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                result = "Error"
-                Return result
+                Return "Error"
             End If
 
             sPath = My.Application.Info.DirectoryPath & "\log"
             If Not Directory.Exists(sPath) Then
                 MessageBox.Show("Path to log Directory not found" & vbNewLine & vbNewLine & sPath & vbNewLine & vbNewLine & "Module=Check.vb" & vbNewLine & "Function=CheckEnv()", myAppNameVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                result = "Error"
-                Return result
+                Return "Error"
             End If
 
             Dim xmlPath As String = My.Application.Info.DirectoryPath & "\config\conf.xml"
             If Not File.Exists(xmlPath) Then
                 MessageBox.Show("Configuration File conf.xml not found" & vbNewLine & vbNewLine & xmlPath & vbNewLine & vbNewLine & "Module=Check.vb" & vbNewLine & "Function=CheckEnv()", myAppNameVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                result = "Error"
-                Return result
+                Return "Error"
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message & vbNewLine & vbNewLine & "Module=Check.vb" & vbNewLine & "Function=CheckEnv()", myAppNameVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            result = "Error"
-            Return result
+            Return "Error"
         End Try
 
-        result = "Ok"
-        Return result
+        Return "Ok"
 
     End Function
     ''' <summary>
@@ -49,7 +42,6 @@ Module Check
     ''' </summary>
     Public Function CheckPath() As String
 
-        Dim result As String = Nothing
         Try
             Dim xmlPath As String = My.Application.Info.DirectoryPath & "\config\conf.xml"
             Dim xmlDoc As XDocument = XDocument.Load(xmlPath)
@@ -59,22 +51,18 @@ Module Check
             Dim RemotePath As String = xmlDoc.<config>.<RemotePath>.Value
             If Not Directory.Exists(LocalPath) Then
                 MessageBox.Show("Check LocalPath settings in conf.xml" & vbNewLine & vbNewLine & LocalPath & vbNewLine & vbNewLine & "Module=Check.vb" & vbNewLine & "Function=CheckPath()", myAppNameVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                result = "Error"
-                Return result
+                Return "Error"
             End If
             If Not Directory.Exists(RemotePath) Then
                 MessageBox.Show("Check RemotePath settings in conf.xml" & vbNewLine & vbNewLine & RemotePath & vbNewLine & vbNewLine & "Module=Check.vb" & vbNewLine & "Function=CheckPath()", myAppNameVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                result = "Error"
-                Return result
+                Return "Error"
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message & vbNewLine & vbNewLine & "Module=Check.vb" & vbNewLine & "Function=CheckPath()", myAppNameVersion, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            result = "Error"
-            Return result
+            Return "Error"
         End Try
 
-        result = "Ok"
-        Return result
+        Return "Ok"
 
     End Function
     ''' <summary>
